@@ -81,10 +81,9 @@ Public Class CalvaVik
             strPF = Environment.GetEnvironmentVariable("programfiles")
         End If
 
-        ' This creates the folder from the field's initial value, because the drive-relative path
-        ' is only assigned on the next line; reports are later written under the reassigned path.
-        System.IO.Directory.CreateDirectory(strPathReps)
+        ' The reports folder on the working drive, created where the reports are written.
         strPathReps = Mid(CurDir(), 1, 2) & "\ValdoraDocs\Reps\Pos\"
+        System.IO.Directory.CreateDirectory(strPathReps)
 
         strNomSuc = ""
         mImpSvr = ""
@@ -345,7 +344,8 @@ Public Class CalvaVik
                 streamRecibo.Write(DtBytes, 0, DtBytes.Length)
                 client.Close()
             End While
-        Catch ex As Exception
+        Catch ex As Exception When Not TypeOf ex Is Threading.ThreadAbortException
+            ' Mono aborts background threads when the program ends; that ends the thread quietly.
             MsgBox(ex.Message)
             DoClose = True
             Application.Exit()
