@@ -73,8 +73,6 @@ Module Program
                             n += 1
                         End While
                         Envia(ns, Ejecuta(cnn, strSql, lst, True))
-                    Case &H6 ' attention
-                        Envia(ns, Done(&HFD, &H20, 0, 0))
                 End Select
             End While
         End Using
