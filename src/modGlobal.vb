@@ -29,7 +29,7 @@ Module modGlobal
         "WHERE c.PdvCta_Fec >= @Ini AND c.PdvCta_Fec < @Fin " &
         "GROUP BY c.PdvCta_Num, c.PdvCta_Fec, c.PdvCta_Sta, c.PdvCta_Cob ORDER BY c.PdvCta_Num"
 
-    ' Sale lines of the day joined to their PLU; {0} is the filter and {1} the grouping.
+    ' Sale lines of the day joined to their PLU; {0} is 0 for sold lines, 1 for cancelled ones.
     Private Const strSqlDet As String =
         "FROM PdvDet d JOIN PdvCta c ON c.PdvCta_Num = d.PdvDet_Cta JOIN PdvPlu p ON p.PdvPlu_Cve = d.PdvDet_Plu " &
         "WHERE c.PdvCta_Fec >= @Ini AND c.PdvCta_Fec < @Fin AND d.PdvDet_Cnc = {0}"
