@@ -323,25 +323,29 @@ Public Class CalvaVik
 
             While True
                 Dim client As System.Net.Sockets.TcpClient = listener.AcceptTcpClient
-                Dim streamRecibo As Net.Sockets.NetworkStream = client.GetStream()
-                ' VB array bounds make this ReceiveBufferSize + 1 bytes; one Read takes only what
-                ' has arrived, and unused trailing zeros are trimmed below.
-                Dim req(client.ReceiveBufferSize) As Byte
-                streamRecibo.Read(req, 0, client.ReceiveBufferSize)
-                Dim ReqReporte As String = System.Text.Encoding.ASCII.GetString(req)
-                Dim strCve As String = ReqReporte.Trim(vbNullChar)
-                LstResultAdd(CType(client.Client.RemoteEndPoint, System.Net.IPEndPoint).Address.ToString + ",Reporte " + strCve + " Solicitado.")
-                ' Reports are built on this thread one at a time, so the next client waits until
-                ' this reply is sent.
-                Dim dtintermediario As String = GeneraReporte(strCve)
-                If dtintermediario = "ok" Then
-                    LstResultAdd(CType(client.Client.RemoteEndPoint, System.Net.IPEndPoint).Address.ToString + ",Reporte " + strCve + " Generado.")
-                Else
-                    LstResultAdd(CType(client.Client.RemoteEndPoint, System.Net.IPEndPoint).Address.ToString + ",Reporte " + strCve + " Error al Generar.")
-                End If
-                ' The reply is the ASCII text "ok" or "no".
-                Dim DtBytes() As Byte = System.Text.Encoding.ASCII.GetBytes(dtintermediario)
-                streamRecibo.Write(DtBytes, 0, DtBytes.Length)
+                ' A client that leaves before its answer is written ends only its own request.
+                Try
+                    Dim streamRecibo As Net.Sockets.NetworkStream = client.GetStream()
+                    ' VB array bounds make this ReceiveBufferSize + 1 bytes; one Read takes only what
+                    ' has arrived, and unused trailing zeros are trimmed below.
+                    Dim req(client.ReceiveBufferSize) As Byte
+                    streamRecibo.Read(req, 0, client.ReceiveBufferSize)
+                    Dim ReqReporte As String = System.Text.Encoding.ASCII.GetString(req)
+                    Dim strCve As String = ReqReporte.Trim(vbNullChar)
+                    LstResultAdd(CType(client.Client.RemoteEndPoint, System.Net.IPEndPoint).Address.ToString + ",Reporte " + strCve + " Solicitado.")
+                    ' Reports are built on this thread one at a time, so the next client waits until
+                    ' this reply is sent.
+                    Dim dtintermediario As String = GeneraReporte(strCve)
+                    If dtintermediario = "ok" Then
+                        LstResultAdd(CType(client.Client.RemoteEndPoint, System.Net.IPEndPoint).Address.ToString + ",Reporte " + strCve + " Generado.")
+                    Else
+                        LstResultAdd(CType(client.Client.RemoteEndPoint, System.Net.IPEndPoint).Address.ToString + ",Reporte " + strCve + " Error al Generar.")
+                    End If
+                    ' The reply is the ASCII text "ok" or "no".
+                    Dim DtBytes() As Byte = System.Text.Encoding.ASCII.GetBytes(dtintermediario)
+                    streamRecibo.Write(DtBytes, 0, DtBytes.Length)
+                Catch ex As Exception When Not TypeOf ex Is Threading.ThreadAbortException
+                End Try
                 client.Close()
             End While
         Catch ex As Exception When Not TypeOf ex Is Threading.ThreadAbortException
@@ -394,9 +398,8 @@ Public Class CalvaVik
         Else
             Dim datragff As String = DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss:ffff") & " - " & str.Split(",")(0) & "  >> /> : " & str.Split(",")(1)
             LstResult.Items.Insert(0, datragff)
-
+            lblReg.Text = LstResult.Items.Count.ToString
         End If
-        lblReg.Text = (LstResult.Items.Count + 1).ToString
     End Sub
 #End Region
 
@@ -421,7 +424,7 @@ Public Class CalvaVik
 
     Public Sub CalculaRep(ByVal strRepN As String)
         ' Keys other than those listed leave Salida as an empty table and still go on to export; a
-        ' key that is not numeric makes the CType below throw, which ends the listener loop.
+        ' key that is not a whole number exports nothing, so GeneraReporte answers "no".
         Dim Salida As New System.Data.DataTable()
         Select Case strRepN
             Case "01"
@@ -437,7 +440,8 @@ Public Class CalvaVik
             Case "07"
                 Salida = CalculaReporte07("0", "localhost", True, False, "01012001")
         End Select
-        ExportaReporte(strPathReps + "Rep" + strRepN + ".pdf", Salida, CType(strRepN, Integer))
+        Dim intRep As Integer
+        If Integer.TryParse(strRepN, intRep) Then ExportaReporte(strPathReps + "Rep" + strRepN + ".pdf", Salida, intRep)
     End Sub
 
     ' '*******fin de aqui se adicciono*****
@@ -459,6 +463,9 @@ Public Class CalvaVik
             mNombreEmpresa = strNombreEmpresa
         End If
         Try
+            ' The old PDF is removed first, so a failed export leaves no file and GeneraReporte
+            ' answers "no" rather than serving a stale report.
+            System.IO.File.Delete(stRepName)
             reporte.SetDataSource(dtResult)
             reporte.SetParameterValue("NombreEmpresa", mNombreEmpresa)
             reporte.SetParameterValue("Titulo", titulorep)
@@ -486,12 +493,11 @@ Public Class CalvaVik
             End If
             ' A printer name that cannot be set is ignored so the export still runs.
             Try : reporte.PrintOptions.PrinterName = mImpSvr : Catch ex As Exception : End Try
-            ' The old PDF is removed first, so a failed export leaves no file and GeneraReporte
-            ' answers "no" rather than serving a stale report.
-            System.IO.File.Delete(stRepName)
             reporte.ExportToDisk(ExportFormatType.PortableDocFormat, stRepName)
         Catch ex As Exception
         End Try
+        ' Each request's document is released, so the engine's jobs and temporary files do not pile up.
+        reporte.Dispose()
     End Sub
 
 

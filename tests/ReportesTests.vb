@@ -66,8 +66,13 @@ Public Class ReportesTests
         th.IsBackground = True
         th.Start()
         Threading.Thread.Sleep(500)
-        For Each par In {({"05", "ok"}), ({"06", "no"})}
-            Using cli As New Net.Sockets.TcpClient("127.0.0.1", 9150)
+        ' A client that leaves before its answer, and a key that is not a number, end only their own
+        ' request: the listener answers the next ones.
+        Using cli As New Net.Sockets.TcpClient("127.0.0.1", 9150) With {.LingerState = New Net.Sockets.LingerOption(True, 0)}
+            cli.GetStream().Write(Text.Encoding.ASCII.GetBytes("05"), 0, 2)
+        End Using
+        For Each par In {({"05", "ok"}), ({"ab", "no"}), ({"06", "no"})}
+            Using cli As New Net.Sockets.TcpClient("127.0.0.1", 9150) With {.ReceiveTimeout = 10000}
                 Dim ns = cli.GetStream()
                 ns.Write(Text.Encoding.ASCII.GetBytes(par(0)), 0, 2)
                 Dim buf(9) As Byte
@@ -76,6 +81,7 @@ Public Class ReportesTests
         Next
         Assert.Contains(frm.LstResult.Items.Cast(Of String), Function(s) s.EndsWith("Reporte 06 Error al Generar."))
         Assert.Contains(frm.LstResult.Items.Cast(Of String), Function(s) s.EndsWith("Reporte 05 Generado."))
+        Assert.Equal(frm.LstResult.Items.Count.ToString, frm.lblReg.Text)
     End Sub
 
     <Fact>
