@@ -335,15 +335,15 @@ Public Class CalvaVik
                     LstResultAdd(CType(client.Client.RemoteEndPoint, System.Net.IPEndPoint).Address.ToString + ",Reporte " + strCve + " Solicitado.")
                     ' Reports are built on this thread one at a time, so the next client waits until
                     ' this reply is sent.
-                    Dim dtintermediario As String = GeneraReporte(strCve)
-                    If dtintermediario = "ok" Then
+                    Dim strRespuesta As String = GeneraReporte(strCve)
+                    If strRespuesta = "ok" Then
                         LstResultAdd(CType(client.Client.RemoteEndPoint, System.Net.IPEndPoint).Address.ToString + ",Reporte " + strCve + " Generado.")
                     Else
                         LstResultAdd(CType(client.Client.RemoteEndPoint, System.Net.IPEndPoint).Address.ToString + ",Reporte " + strCve + " Error al Generar.")
                     End If
                     ' The reply is the ASCII text "ok" or "no".
-                    Dim DtBytes() As Byte = System.Text.Encoding.ASCII.GetBytes(dtintermediario)
-                    streamRecibo.Write(DtBytes, 0, DtBytes.Length)
+                    Dim bytRespuesta() As Byte = System.Text.Encoding.ASCII.GetBytes(strRespuesta)
+                    streamRecibo.Write(bytRespuesta, 0, bytRespuesta.Length)
                 Catch ex As Exception When Not TypeOf ex Is Threading.ThreadAbortException
                 End Try
                 client.Close()
@@ -382,10 +382,10 @@ Public Class CalvaVik
     End Function
 
 #Region "Threading Delegates"
-    Private Delegate Sub LstAddInvoker(ByVal srt As String)
+    Private Delegate Sub LstAddInvoker(ByVal str As String)
 #End Region
 
-#Region "ListView Delegates Implenetations"
+#Region "ListBox Delegates Implementations"
     ''' <summary>
     ''' Calls from other threads are re-posted to the UI thread. The text must hold a comma: the
     ''' part before the first comma is shown as the source and the part after it as the message, so
@@ -396,8 +396,8 @@ Public Class CalvaVik
             Dim d As New LstAddInvoker(AddressOf LstResultAdd)
             LstResult.BeginInvoke(d, New Object() {str})
         Else
-            Dim datragff As String = DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss:ffff") & " - " & str.Split(",")(0) & "  >> /> : " & str.Split(",")(1)
-            LstResult.Items.Insert(0, datragff)
+            Dim strRenglon As String = DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss:ffff") & " - " & str.Split(",")(0) & "  >> /> : " & str.Split(",")(1)
+            LstResult.Items.Insert(0, strRenglon)
             lblReg.Text = LstResult.Items.Count.ToString
         End If
     End Sub
