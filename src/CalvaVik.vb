@@ -365,10 +365,7 @@ Public Class CalvaVik
 
         For Each ip As System.Net.IPAddress In host.AddressList
             If ip.AddressFamily = Net.Sockets.AddressFamily.InterNetwork Then
-                Dim tmp As String = ip.ToString()
-
-
-                resul = (tmp)
+                resul = ip.ToString()
                 Exit For
             End If
         Next
